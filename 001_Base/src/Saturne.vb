@@ -51,6 +51,12 @@ Public Class clsMySQL
 
 #End Region
 
+    Public Sub New(ByVal sConnectionString As String)
+        MyBase.New("DataAccessOdbc")
+        m_sConnectionString = sConnectionString
+        SetConnectionString = sConnectionString
+    End Sub
+
 
     Public Sub AddUserTo_PROG_USERS(ByRef iDispNo As Integer, ByRef iSatPersNo As Integer)
         'Adds the user (iSatPersNo) to the PROG_USERS table.

@@ -145,6 +145,23 @@ Partial Public Class UserDGV1
     Return False
   End Function
 
+  ''' <summary>
+  ''' Records the row under the pointer as the drag source, with a box of the system's drag size
+  ''' around the point; off the rows no drag is pending.
+  ''' </summary>
+  Private Sub dataGridView1_MouseDown(ByVal sender As Object, _
+    ByVal e As System.Windows.Forms.MouseEventArgs)
+
+    rowIndexSrc = DataGridView1.HitTest(e.X, e.Y).RowIndex
+    If rowIndexSrc <> -1 Then
+      Dim dragSize As Size = SystemInformation.DragSize
+      dragBoxSrc = New Rectangle(New Point(e.X - (dragSize.Width \ 2), e.Y - (dragSize.Height \ 2)), dragSize)
+    Else
+      dragBoxSrc = Rectangle.Empty
+    End If
+
+  End Sub
+
   Private Sub dataGridView1_MouseMove(ByVal sender As Object, _
     ByVal e As System.Windows.Forms.MouseEventArgs) _
     Handles Me.MouseMove

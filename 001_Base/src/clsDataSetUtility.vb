@@ -166,6 +166,8 @@ Public Module clsDataSetUtility
                                     ByVal rsData As DataView, _
                                     ByVal indexColumn As Integer)
 
+    dgView.DataSource = rsData
+
   End Sub
 
   Public Function GetSelectedRow(ByVal dgView As DataGridView) _

@@ -120,9 +120,7 @@ Public Class clsUtil
     Public Shared Function IIFStr(ByVal oExpression As Object, ByVal oTestValue As Object, ByVal oValueTrue As Object, ByVal sValueFalse As String) As Object
         ' Nothing returns an empty string, not sValueFalse.
         If oExpression Is Nothing Then Return String.Empty
-        ' Is compares references, so equal values in separate boxes or separate string instances
-        ' take the false branch.
-        If oExpression Is oTestValue Then Return oValueTrue
+        If oExpression.Equals(oTestValue) Then Return oValueTrue
         Return sValueFalse
     End Function
     ''' <summary>
