@@ -1,5 +1,3 @@
-Imports Base
-Imports Base.Business
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
