@@ -17,4 +17,4 @@ mariadb -e "CREATE DATABASE IF NOT EXISTS saturne_test;
     GRANT ALL ON saturne_test.* TO 'saturne_test'@'localhost';"
 # The tests start from a user with no saved settings (Mono keeps GetSetting's values here).
 export MONO_REGISTRY_PATH="$(mktemp -d)"
-dotnet test DWGSearch.sln 2>&1 | tee /tmp/dwgsearch-tests.log
+timeout 1800 dotnet test DWGSearch.sln 2>&1 | tee /tmp/dwgsearch-tests.log

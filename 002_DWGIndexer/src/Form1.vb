@@ -256,6 +256,7 @@ Public Class Form1
                                 Else
                                     'Last indexing did not complete. Delete File Data and try again
                                     ToolStripStatusLabel1.Text = "Indexing file: " & sDirectoryName & clsInfo.Name
+                                    m_cDataSetProcess.DeleteEntitiesData(CInt(dsFiles.Tables(0).Rows(0).Item("FileID")))
                                     ReadEntities(dsFiles, clsInfo, sDirectoryName, CInt(dsFiles.Tables(0).Rows(0).Item("FileID")))
                                 End If
                             Else 'file has been modified since last indexing. Delete Entities Data and try again

@@ -10,6 +10,16 @@ Namespace Business
     Public Class clsDataSetProcess
         Inherits BusinessObject
 
+        Private m_dsFiles As DataSet        'tbFiles
+        Private m_dsBlockDef As DataSet     'tbBlockDefinitions
+        Private m_dsBlockRef As DataSet     'tbBlockReferences
+        Private m_dsLayers As DataSet       'tbLayers
+        Private m_dsText As DataSet         'tbTextItems
+
+        Public Sub New(ByVal sDataAccess As String)
+            MyBase.New(sDataAccess)
+        End Sub
+
         ''' <summary>
         ''' Each output string gets a padded label so the totals line up in a fixed-width list. When
         ''' a count comes back negative, a message box is shown and that ByRef string keeps its
@@ -124,7 +134,7 @@ Namespace Business
         Public Function FindFileInDB(ByVal sDirectoryName As String, ByVal sFileName As String) As DataSet
             ' Single quotes are doubled so names with an apostrophe still match. For example,
             ' Bob's Plan.dwg becomes 'Bob''s Plan.dwg' in the SQL.
-            TableName = "tbFiles'"
+            TableName = "tbFiles"
             'SQL expression must generate a DataSet containing rows matched with existing database files.
             'Still can contain single quotes (sFileName with quotes).
             Dim sql As String = "SELECT * FROM tbFiles" & " WHERE " & _
@@ -162,7 +172,7 @@ Namespace Business
         'Modifications:
         Public Function UpdateFileMessage(ByVal clsInfo As System.IO.FileInfo, ByVal iFileID As Integer, ByVal sMessage As String) As Integer
             ' A row with iFileID must exist; with no match, Rows(0) throws.
-            TableName = "tbFiles'"
+            TableName = "tbFiles"
             Dim dsFiles As DataSet = GetDataSet("SELECT * FROM tbFiles WHERE FileID = " & iFileID & " ;")
             dsFiles.Tables(0).Rows(0)("Message") = sMessage
             ' Stores the file's own last write time, not the time of this update.
