@@ -2,6 +2,7 @@ Option Strict On
 Option Explicit On
 Public Class Form1
     Dim m_cMainFormSettings As Base.clsMainFormSettings
+    Private objFiles As clsAccess_Local
     Public sDBPathAndFileName As String
     Private PerformanceTime As New Stopwatch
     Private dsFiles As DataSet
@@ -83,6 +84,8 @@ Public Class Form1
 
         Dim CellStyle As New DataGridViewCellStyle()
         CellStyle.SelectionBackColor = Color.SkyBlue
+        ' The grid's own font, set in the style, which Mono's link cells paint with.
+        CellStyle.Font = dgvMain.Font
         dgvMain.DefaultCellStyle = CellStyle
 
         Dim colFileName As New DataGridViewLinkColumn()
