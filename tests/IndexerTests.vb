@@ -123,31 +123,24 @@ Public Class IndexerTests
     End Sub
 
     <Fact>
-    Public Sub Delete_all_data_then_compact_keeps_an_empty_working_database()
+    Public Sub Compacting_keeps_the_data_and_delete_all_then_index_starts_anew()
         File.WriteAllLines(m_sDrawings & "a.dwg", {"MODEL TEXT one", "BLOCK B1", "MODEL INSERT B1"})
         Index()
+        ' CompactRepairAccessDB splits the folder from the name at the last backslash, as on Windows.
+        Dim sWindowsPath As String = Path.GetDirectoryName(m_sDbFile) & "\" & Path.GetFileName(m_sDbFile)
+        DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(sWindowsPath)
+        Assert.Single(Directory.GetFiles(Path.GetDirectoryName(m_sDbFile)))
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbBlockDefinitions"))
+
         m_cData.ExecuteNonQuery("INSERT INTO tbLayers (FileID) VALUES (1)")
         m_cData.DeleteAllExistingData()
         For Each sTable As String In {"tbFiles", "tbBlockDefinitions", "tbBlockReferences", "tbTextItems", "tbLayers"}
             Assert.Equal(0L, m_cData.GetFilesCount(sTable))
         Next
-
-        ' CompactRepairAccessDB splits the folder from the name at the last backslash, as on Windows.
-        Dim sWindowsPath As String = Path.GetDirectoryName(m_sDbFile) & "\" & Path.GetFileName(m_sDbFile)
         DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(sWindowsPath, "DB_PASSWORD_PLACEHOLDER")
         Assert.Single(Directory.GetFiles(Path.GetDirectoryName(m_sDbFile)))
         Index()
         Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbFiles"))
-    End Sub
-
-    <Fact>
-    Public Sub Compacting_keeps_the_data()
-        File.WriteAllLines(m_sDrawings & "a.dwg", {"MODEL TEXT one", "BLOCK B1"})
-        Index()
-        Dim sWindowsPath As String = Path.GetDirectoryName(m_sDbFile) & "\" & Path.GetFileName(m_sDbFile)
-        DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(sWindowsPath)
-        Assert.Single(Directory.GetFiles(Path.GetDirectoryName(m_sDbFile)))
-        Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbFiles"))
-        Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbBlockDefinitions"))
+        Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbBlockReferences"))
     End Sub
 End Class

@@ -84,8 +84,9 @@ Public Class Form1
 
         Dim CellStyle As New DataGridViewCellStyle()
         CellStyle.SelectionBackColor = Color.SkyBlue
-        ' The grid's own font, set in the style, which Mono's link cells paint with.
+        ' The grid's own font and text colour, which .NET fills into a style that lacks them and Mono does not.
         CellStyle.Font = dgvMain.Font
+        CellStyle.ForeColor = dgvMain.ForeColor
         dgvMain.DefaultCellStyle = CellStyle
 
         Dim colFileName As New DataGridViewLinkColumn()
