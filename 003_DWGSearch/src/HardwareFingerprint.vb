@@ -1,9 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Management
-Imports System.Security.Cryptography
-
 '***************************************************************************************************
 'Name:          HardwareFingerprint
 'Synopsis:      Identifies this machine by the parts chosen with the Use... flags, read through WMI.

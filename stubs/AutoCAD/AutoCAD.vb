@@ -11,8 +11,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Runtime.InteropServices
-
 Namespace Global.AutoCADStandIn
 
     <ComVisible(True), ProgId("AutoCAD.Application.18")>

@@ -8,9 +8,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Text.RegularExpressions
-Imports Mono.Data.Sqlite
-
 Namespace Global.System.Data.OleDb
 
     Friend Class OleDbConnection

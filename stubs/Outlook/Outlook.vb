@@ -8,9 +8,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Net.Mail
-Imports System.Runtime.InteropServices
-
 Namespace Global.OutlookStandIn
 
     <ComVisible(True), ProgId("Outlook.Application")>

@@ -7,9 +7,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.IO
-Imports System.Net.NetworkInformation
-
 Namespace Global.System.Management
 
     Friend Class ManagementObject

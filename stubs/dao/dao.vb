@@ -7,8 +7,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports Mono.Data.Sqlite
-
 Namespace Global.dao
 
     Friend Class DBEngine

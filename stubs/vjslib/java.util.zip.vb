@@ -6,8 +6,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.IO.Compression
-
 Namespace Global.java.util.zip
 
     Friend Class ZipEntry

@@ -1,9 +1,6 @@
 Option Strict Off
 Option Explicit On
 
-Imports System.Data.OleDb
-Imports System.Data.Odbc
-
 Namespace Business
 
     '***************************************************************************************************
