@@ -6,7 +6,7 @@ Public Class SearchTests
     Private ReadOnly m_objFiles As DWG_Search.clsAccess_Local
 
     Public Sub New()
-        Dim sFile As String = NewDatabaseFile(File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "DWG_Search.sql")).Split(";"c).Where(Function(s) s.Trim <> "").ToArray())
+        Dim sFile As String = IndexerTests.NewSchemaDatabase()
         m_objFiles = New DWG_Search.clsAccess_Local()
         m_objFiles.SetConnectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;Data Source=" & sFile & ";Mode=Share Deny None; Jet OLEDB:Database Password='<db-password>'"
         For Each sSQL As String In {
