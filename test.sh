@@ -4,11 +4,13 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
-export DISPLAY="${DISPLAY:-:99}"
-if [ ! -e "/tmp/.X11-unix/X${DISPLAY#:}" ]; then
-    (Xvfb "$DISPLAY" -screen 0 1280x1024x24 >/dev/null 2>&1 &)
-    sleep 2
-fi
+# An Xvfb of its own on the first free display (a socket left behind by a dead server is skipped).
+display_file="$(mktemp)"
+Xvfb -displayfd 3 -screen 0 1280x1024x24 3>"$display_file" >/dev/null 2>&1 &
+xvfb_pid=$!
+trap 'kill $xvfb_pid 2>/dev/null || true' EXIT
+for _ in $(seq 100); do [ -s "$display_file" ] && break; sleep 0.1; done
+export DISPLAY=":$(cat "$display_file")"
 if ! mariadb-admin ping >/dev/null 2>&1; then
     service mariadb start >/dev/null
 fi
