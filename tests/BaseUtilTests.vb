@@ -6,16 +6,15 @@ Public Class ZipTests
         Directory.CreateDirectory(sFolder & "src")
         File.WriteAllText(sFolder & "src/a.txt", "alpha")
         File.WriteAllBytes(sFolder & "src/b.bin", Enumerable.Range(0, 3000).Select(Function(i) CByte(i Mod 256)).ToArray())
-        ' DoZip drops the first three characters, a drive root on Windows; "//" & "/tmp/..." is the same path here.
-        Dim sNames() As String = {"//" & sFolder & "src/a.txt", "//" & sFolder & "src/b.bin"}
+        Dim sNames() As String = {sFolder & "src/a.txt", sFolder & "src/b.bin"}
         Dim iDone As Integer = 0
         Dim oZip As New clsZip()
         AddHandler oZip.DoneWithFile, Sub(i, s) iDone = i
         Assert.True(oZip.DoZip(sNames, sFolder & "all.zip"))
         Assert.Equal(2, iDone)
 
+        ' A new folder: UnZip makes the folders that the entries name.
         Dim sOut As String = sFolder & "out/"
-        Directory.CreateDirectory(sOut & sFolder.Substring(1) & "src")
         Assert.True(clsZip.UnZip(sFolder & "all.zip", sOut))
         Assert.Equal("alpha", File.ReadAllText(sOut & sFolder.Substring(1) & "src/a.txt"))
         Assert.Equal(File.ReadAllBytes(sFolder & "src/b.bin"), File.ReadAllBytes(sOut & sFolder.Substring(1) & "src/b.bin"))
@@ -98,7 +97,7 @@ End Class
 
 Public Class UserDGV1Tests
     <Fact>
-    Public Sub Clear_List_removes_the_selected_rows_or_all_rows_and_counts_them()
+    Public Sub Clear_List_removes_the_selected_rows_or_all_rows_and_a_dragged_row_moves()
         Using frm As New Form()
             Dim grid As New UserDGV1()
             frm.Controls.Add(grid)
@@ -121,6 +120,32 @@ Public Class UserDGV1Tests
             grid.btnClearList.PerformClick()
             Assert.Equal(0, grid.DataGridView1.Rows.Count)
             Assert.Equal("Total: 0, Selected: 0", grid.Label1.Text)
+
+            ' Base's example: a cell of b, then rows a and c selected, Clear List; then b again, Clear List.
+            grid.DataGridView1.SelectionMode = DataGridViewSelectionMode.RowHeaderSelect
+            For Each s As String In {"a", "b", "c", "d"}
+                grid.DataGridView1.Rows.Add(s)
+            Next
+            grid.DataGridView1.CurrentCell = grid.DataGridView1.Rows(1).Cells(0)
+            grid.DataGridView1.Rows(0).Selected = True
+            grid.DataGridView1.Rows(2).Selected = True
+            grid.btnClearList.PerformClick()
+            grid.DataGridView1.CurrentCell = grid.DataGridView1.Rows(0).Cells(0)
+            grid.btnClearList.PerformClick()
+            Assert.Equal(0, grid.DataGridView1.Rows.Count)
+
+            ' The current row pressed (which opens its cell's edit) and dropped on another row lands there;
+            ' the rows between shift by one.
+            For Each s As String In {"a", "b", "c", "d"}
+                grid.DataGridView1.Rows.Add(s)
+            Next
+            Dim OnGridEvent = Sub(sName As String, e As EventArgs) GetType(DataGridView).GetMethod(sName, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid.DataGridView1, New Object() {e})
+            Dim rcSource As Rectangle = grid.DataGridView1.GetCellDisplayRectangle(0, 1, False)
+            Dim ptTarget As Point = grid.DataGridView1.PointToScreen(grid.DataGridView1.GetCellDisplayRectangle(0, 3, False).Location + New Size(5, 5))
+            grid.DataGridView1.CurrentCell = grid.DataGridView1.Rows(1).Cells(0)
+            OnGridEvent("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, rcSource.X + 5, rcSource.Y + 5, 0))
+            OnGridEvent("OnDragDrop", New DragEventArgs(New DataObject(grid.DataGridView1.Rows(1)), 0, ptTarget.X, ptTarget.Y, DragDropEffects.Move, DragDropEffects.Move))
+            Assert.Equal({"a", "c", "d", "b"}, grid.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value.ToString).ToArray())
         End Using
     End Sub
 End Class

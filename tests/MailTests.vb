@@ -17,5 +17,9 @@ Public Class MailTests
         Assert.Contains("See the plan.", sMessage)
         Assert.Matches("name=""?plan\.txt", sMessage)
         Assert.Contains(Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("attached plan")), sMessage)
+
+        ' No recipient at all: the error comes back and nothing more is sent.
+        Assert.NotNull(New clsOutlookRedemption().Send_Mail(";", "", "", "Drawings", "See the plan.", ""))
+        Assert.Single(Directory.GetFiles(sFolder & "outbox", "*.eml"))
     End Sub
 End Class

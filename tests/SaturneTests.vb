@@ -41,8 +41,8 @@ Public Class SaturneTests
 
     <Fact>
     Public Sub Working_days_skip_weekends_and_Canadian_holidays_both_ways()
-        MakeTable("FERIE", "FERIE_NO INT, FERIE_DATE DATE", "1, '2026-12-25'", "2, '2026-12-22'")
-        MakeTable("FERIE_DESC", "FERIE_NO INT, CDN_FERIE INT", "1, 1", "2, 0")
+        MakeTable("FERIE", "FERIE_NO INT, FERIE_DATE DATE", "1, '2026-12-25'", "2, '2026-12-22'", "3, '2026-12-26'")
+        MakeTable("FERIE_DESC", "FERIE_NO INT, CDN_FERIE INT", "1, 1", "2, 0", "3, 1")
         Assert.Equal(#12/21/2026#, m_oMySql.AddDays_OffsetForHolidays(#12/18/2026#, 1))
         Assert.Equal(#12/22/2026#, m_oMySql.AddDays_OffsetForHolidays(#12/21/2026#, 1))
         Assert.Equal(#12/28/2026#, m_oMySql.AddDays_OffsetForHolidays(#12/24/2026#, 1))

@@ -252,7 +252,8 @@ Public Class clsMySQL
         'Nov 7, 2007
         '------------------------------------------------------------------------------
 
-        'Each holiday or weekend day met moves the target one more day in the same direction.
+        'Each holiday or weekend day met moves the target one more day in the same direction;
+        'a holiday on a weekend day counts once.
         'A negative iNumberOfDays counts backward.
         Dim dr() As DataRow
         Dim iDayStep As Integer
@@ -270,9 +271,7 @@ Public Class clsMySQL
             dr = m_dtCanadianHolidays.Select(String.Format("FERIE_DATE='{0}'", Convert.ToDateTime(dDate).ToShortDateString), "FERIE_DATE")
             If dr.Length = 1 Then
                 iNumberOfDays = iNumberOfDays + (1 * iDayStep)
-            End If
-
-            If Weekday(dDate, FirstDayOfWeek.Sunday) = 7 Or Weekday(dDate, FirstDayOfWeek.Sunday) = 1 Then
+            ElseIf Weekday(dDate, FirstDayOfWeek.Sunday) = 7 Or Weekday(dDate, FirstDayOfWeek.Sunday) = 1 Then
                 iNumberOfDays = iNumberOfDays + (1 * iDayStep)
             End If
         End While

@@ -29,7 +29,7 @@ Partial Public Class UserDGV1
     ToolTip1.SetToolTip(btnClearList, "Clears selected items from the list or clears them all if no item is selected.")
     ' Tab moves focus out of the grid to the next control instead of moving between cells.
     DataGridView1.StandardTab = True
-    AddHandler Me.MouseDown, AddressOf dataGridView1_MouseDown
+    AddHandler DataGridView1.MouseDown, AddressOf dataGridView1_MouseDown
   End Sub
 
 #Region "DataGrid Events"
@@ -164,7 +164,7 @@ Partial Public Class UserDGV1
 
   Private Sub dataGridView1_MouseMove(ByVal sender As Object, _
     ByVal e As System.Windows.Forms.MouseEventArgs) _
-    Handles Me.MouseMove
+    Handles DataGridView1.MouseMove
 
     If (e.Button And MouseButtons.Left) = MouseButtons.Left Then
 
@@ -247,7 +247,7 @@ Partial Public Class UserDGV1
 
   Private Sub dataGridView1_DragOver(ByVal sender As Object, _
     ByVal e As System.Windows.Forms.DragEventArgs) _
-    Handles Me.DragOver
+    Handles DataGridView1.DragOver
 
     ' Only a drag that allows exactly Move, which is the row drag started in MouseMove, is steered
     ' here. Other drags fall through with their effect unchanged.
@@ -319,6 +319,8 @@ Partial Public Class UserDGV1
     If e.Effect = DragDropEffects.Move Then
       Dim rowToMove As DataGridViewRow = TryCast(e.Data.GetData( _
           GetType(DataGridViewRow)), DataGridViewRow)
+      ' An edit still open in the source cell would write its old value back over the move.
+      DataGridView1.EndEdit()
       MoveRow(rowIndexSrc, rowIndexTar)
     End If
 
@@ -342,8 +344,9 @@ Partial Public Class UserDGV1
     ByVal e As System.EventArgs) Handles DataGridView1.CurrentCellChanged
 
     ' Redraw the top old row only if it was not the new row
-    If oldRowIndex <> -1 Then
-      ' CurrentCellAddress.Y is -1 when there is no current cell, hence the check. Repainting the
+    If oldRowIndex <> -1 AndAlso oldRowIndex < DataGridView1.Rows.Count Then
+      ' CurrentCellAddress.Y is -1 when there is no current cell, and a row removed since leaves
+      ' an index past the rows, hence the check. Repainting the
       ' old row erases the focus rectangle that RowPostPaint drew across it.
       DataGridView1.InvalidateRow(oldRowIndex)
     End If

@@ -11,9 +11,9 @@ Public Class clsError
     Public Shared Sub FormatErrorText(ByVal ex As Exception, ByVal sText As String)
         Dim sErrorText As String = ex.Message
         If sText <> "" Then sErrorText = sText & vbNewLine & sErrorText
-        sErrorText = sErrorText & vbNewLine & vbNewLine & ex.StackTrace
 
-        clsLogToFile.WriteToErrorLog(clsLogToFile.Title.None, sErrorText, "")
+        'The stack trace goes to the error log only: it would make the box taller than the screen.
+        clsLogToFile.WriteToErrorLog(clsLogToFile.Title.None, sErrorText & vbNewLine & vbNewLine & ex.StackTrace, "")
         MsgBox(sErrorText, MsgBoxStyle.Critical, My.Application.Info.Title)
     End Sub
 

@@ -19,9 +19,8 @@ Public Class clsZip
             For Each strFileName In strFileNames
                 iFileCount += 1
                 Dim fis As New java.io.FileInputStream(strFileName)
-                ' The first three characters are dropped, as for a drive root: "C:\data\a.txt"
-                ' becomes "data/a.txt".
-                Dim ze As New java.util.zip.ZipEntry(strFileName.Substring(3).Replace("\", "/"))
+                ' The path's root is dropped: "C:\data\a.txt" becomes "data/a.txt", "/data/a.txt" too.
+                Dim ze As New java.util.zip.ZipEntry(strFileName.Substring(System.IO.Path.GetPathRoot(strFileName).Length).Replace("\", "/"))
 
                 zos.putNextEntry(ze)
                 ' read returns -1 at end of stream. The array holds 1025 elements.
@@ -75,6 +74,8 @@ Public Class clsZip
                     End If
                 Else
 
+                    ' DoZip writes no folder entries, so the file's folder is made here.
+                    My.Computer.FileSystem.CreateDirectory(System.IO.Path.GetDirectoryName(strLocation & ze.getName))
                     Dim file As New java.io.FileOutputStream(strLocation.Replace("\", "/") & ze.getName)
                     While True
                         len = zis.read(buffer)

@@ -29,6 +29,8 @@ Namespace Global.OutlookStandIn
         Public ReadOnly Attachments As New SafeAttachments
 
         Public Sub Send()
+            'Outlook sends no message without a recipient (Mono's SmtpClient does not check it).
+            If Recipients.Count = 0 Then Throw New InvalidOperationException("The message has no recipient.")
             Dim sFolder As String = Environment.GetEnvironmentVariable("OUTLOOK_PICKUP_DIR")
             If String.IsNullOrEmpty(sFolder) Then sFolder = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "outlook-pickup")
             System.IO.Directory.CreateDirectory(sFolder)
