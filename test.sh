@@ -17,6 +17,6 @@ fi
 mariadb -e "CREATE DATABASE IF NOT EXISTS saturne_test;
     CREATE USER IF NOT EXISTS 'saturne_test'@'localhost' IDENTIFIED BY 'saturne_test';
     GRANT ALL ON saturne_test.* TO 'saturne_test'@'localhost';"
-# The tests start from a user with no saved settings (Mono keeps GetSetting's values here).
-export MONO_REGISTRY_PATH="$(mktemp -d)"
-timeout 1800 dotnet test DWGSearch.sln 2>&1 | tee /tmp/dwgsearch-tests.log
+timeout 1800 dotnet build DWGSearch.sln 2>&1 | tee /tmp/dwgsearch-tests.log
+# The tests start from a user with no saved settings: Mono keeps GetSetting's values under $HOME.
+HOME="$(mktemp -d)" timeout 1800 dotnet test DWGSearch.sln --no-build 2>&1 | tee -a /tmp/dwgsearch-tests.log

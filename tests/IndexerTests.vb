@@ -126,9 +126,7 @@ Public Class IndexerTests
     Public Sub Compacting_keeps_the_data_and_delete_all_then_index_starts_anew()
         File.WriteAllLines(m_sDrawings & "a.dwg", {"MODEL TEXT one", "BLOCK B1", "MODEL INSERT B1"})
         Index()
-        ' CompactRepairAccessDB splits the folder from the name at the last backslash, as on Windows.
-        Dim sWindowsPath As String = Path.GetDirectoryName(m_sDbFile) & "\" & Path.GetFileName(m_sDbFile)
-        DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(sWindowsPath)
+        DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(m_sDbFile)
         Assert.Single(Directory.GetFiles(Path.GetDirectoryName(m_sDbFile)))
         Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbBlockDefinitions"))
 
@@ -137,7 +135,7 @@ Public Class IndexerTests
         For Each sTable As String In {"tbFiles", "tbBlockDefinitions", "tbBlockReferences", "tbTextItems", "tbLayers"}
             Assert.Equal(0L, m_cData.GetFilesCount(sTable))
         Next
-        DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(sWindowsPath, "DB_PASSWORD_PLACEHOLDER")
+        DWG_Indexer.clsAccess_Local.CompactRepairAccessDB(m_sDbFile, "DB_PASSWORD_PLACEHOLDER")
         Assert.Single(Directory.GetFiles(Path.GetDirectoryName(m_sDbFile)))
         Index()
         Assert.Equal(1L, Count("SELECT COUNT(*) FROM tbFiles"))

@@ -72,8 +72,8 @@ Public Class SearchTests
 End Class
 
 ''' <summary>
-''' The trial and licence checks, for a user with no saved settings (test.sh gives the tests an
-''' empty settings store).
+''' The trial and licence checks, for a user with no saved settings (test.sh gives the tests a HOME
+''' of their own, where Mono keeps GetSetting's values).
 ''' </summary>
 Public Class TrialTests
     <Fact>

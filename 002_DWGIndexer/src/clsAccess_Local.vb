@@ -12,8 +12,8 @@ Public Class clsAccess_Local
         Dim sTemp As String
         '-----------------
         Try
-            sTemp = sDBFILE
-            ' Keeps only the file name, so C:\data\idx.mdb splits into C:\data\ and idx.mdb.
+            sTemp = sDBFILE.Replace("/", "\")
+            ' Keeps only the file name, so C:\data\idx.mdb splits into C:\data\ and idx.mdb (/data/idx.mdb too).
             Do While InStr(1, sTemp, "\") > 0
                 sTemp = Right(sTemp, Len(sTemp) - InStr(1, sTemp, "\"))
             Loop

@@ -12,11 +12,9 @@ Public Class clsObjectDBXLateBind
 #Region "Variables"
     Private m_oAcadApp As Object        'AutoCAD.Application
     Private m_oDBXDoc As Object         'ObjectDBX.AxDbDocument
-    Private m_sExitText As String       'Text of the caller's Exit button
 #End Region
 
     Public Sub New(ByVal sText As String)
-        m_sExitText = sText
     End Sub
 
     ''' <summary>

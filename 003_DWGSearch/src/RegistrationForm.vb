@@ -32,8 +32,4 @@ Public Class RegistrationForm
         End If
     End Sub
 
-    Private Sub btnClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnClose.Click
-        Me.Close()
-    End Sub
-
 End Class

@@ -16,7 +16,6 @@ Namespace Global.AutoCADStandIn
     <ComVisible(True), ProgId("AutoCAD.Application.18")>
     Public Class AcadApplication
         Public Visible As Boolean
-        Public ReadOnly Version As String = "18.0"
         Public ActiveDocument As New AcadDocument
 
         Public Function GetInterfaceObject(ByVal sProgId As String) As Object
@@ -74,7 +73,6 @@ Namespace Global.AutoCADStandIn
         Inherits List(Of AcadEntity)
         Public ReadOnly Name As String
         Public ReadOnly IsLayout As Boolean
-        Public ReadOnly IsXRef As Boolean = False
 
         Public Sub New(ByVal sName As String, ByVal bIsLayout As Boolean)
             Name = sName

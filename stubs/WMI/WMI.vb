@@ -1,8 +1,8 @@
 '***************************************************************************************************
 ' STAND-IN for WMI (System.Management), compiled into DWG Search only off Windows, where Mono's
-' System.Management throws NotImplementedException. Only the members that HardwareFingerprint calls;
-' the WMI classes and properties it reads are answered from this machine's /sys and /proc data and its
-' network interfaces, Nothing where the machine has none.
+' System.Management throws NotImplementedException. Only the members that HardwareFingerprint calls,
+' and only the WMI classes that DWG Search turns on (the BIOS and the disks): their properties are
+' answered from this machine's /sys data, Nothing where the machine has none.
 '***************************************************************************************************
 Option Strict Off
 Option Explicit On
@@ -25,7 +25,7 @@ Namespace Global.System.Management
         End Sub
 
         ''' <summary>
-        ''' The first line of a /sys or /proc file; Nothing when it is missing or can't be read.
+        ''' The first line of a /sys file; Nothing when it is missing or can't be read.
         ''' </summary>
         Friend Shared Function ReadLine(ByVal sPath As String) As String
             Try
@@ -53,27 +53,12 @@ Namespace Global.System.Management
             Dim instances As New ManagementObjectCollection
             Dim mo As ManagementObject
             Select Case m_sPath
-                Case "Win32_Processor"
-                    mo = New ManagementObject
-                    For Each sLine As String In File.ReadAllLines("/proc/cpuinfo")
-                        Dim sParts() As String = sLine.Split(New Char() {":"c}, 2)
-                        If sParts.Length < 2 Then Exit For
-                        If sParts(0).Trim = "vendor_id" Then mo.Add("Manufacturer", sParts(1).Trim)
-                        If sParts(0).Trim = "model name" Then mo.Add("Name", sParts(1).Trim)
-                    Next
-                    instances.Add(mo)
                 Case "Win32_BIOS"
                     mo = New ManagementObject
                     mo.Add("Manufacturer", ManagementObject.ReadLine(DMI & "bios_vendor"))
                     mo.Add("SMBIOSBIOSVersion", ManagementObject.ReadLine(DMI & "bios_version"))
                     mo.Add("ReleaseDate", ManagementObject.ReadLine(DMI & "bios_date"))
                     mo.Add("SerialNumber", ManagementObject.ReadLine(DMI & "product_serial"))
-                    instances.Add(mo)
-                Case "Win32_BaseBoard"
-                    mo = New ManagementObject
-                    mo.Add("Manufacturer", ManagementObject.ReadLine(DMI & "board_vendor"))
-                    mo.Add("Product", ManagementObject.ReadLine(DMI & "board_name"))
-                    mo.Add("SerialNumber", ManagementObject.ReadLine(DMI & "board_serial"))
                     instances.Add(mo)
                 Case "Win32_DiskDrive"
                     For Each sBlock As String In Directory.GetDirectories("/sys/block")
@@ -82,23 +67,6 @@ Namespace Global.System.Management
                             mo.Add("Model", ManagementObject.ReadLine(sBlock & "/device/model"))
                             mo.Add("SerialNumber", ManagementObject.ReadLine(sBlock & "/device/serial"))
                             mo.Add("TotalSectors", ManagementObject.ReadLine(sBlock & "/size"))
-                            instances.Add(mo)
-                        End If
-                    Next
-                Case "Win32_VideoController"
-                    If Directory.Exists("/sys/class/drm") Then
-                        For Each sCard As String In Directory.GetDirectories("/sys/class/drm", "card?")
-                            mo = New ManagementObject
-                            mo.Add("Name", ManagementObject.ReadLine(sCard & "/device/vendor") & ":" & ManagementObject.ReadLine(sCard & "/device/device"))
-                            instances.Add(mo)
-                        Next
-                    End If
-                Case "Win32_NetworkAdapterConfiguration"
-                    For Each nic As NetworkInterface In NetworkInterface.GetAllNetworkInterfaces()
-                        If nic.NetworkInterfaceType <> NetworkInterfaceType.Loopback Then
-                            mo = New ManagementObject
-                            mo.Add("MACAddress", String.Join(":", nic.GetPhysicalAddress().GetAddressBytes().Select(Function(b) b.ToString("X2"))))
-                            mo.Add("IPEnabled", nic.OperationalStatus = OperationalStatus.Up)
                             instances.Add(mo)
                         End If
                     Next
