@@ -92,6 +92,27 @@ Public Class UtilTests
         Assert.True(clsUtil.BitIsSet(Integer.MinValue, 31))
         Assert.True(New clsUtil().BitIsSet(5L, 0L))
         Assert.Equal(5L, New clsUtil().BitSet(4, 0))
+        Assert.Equal(2147483648L, New clsUtil().BitSet(0, 31))
+        Assert.False(New clsUtil().BitIsSet(1L << 32, 31))
+    End Sub
+
+    <Fact>
+    Public Sub Conversions_give_defaults_for_Nothing_and_convert_between_number_types()
+        Assert.Equal(0.0, clsUtil.BetterCDbl(Nothing))
+        Assert.False(clsUtil.BetterCBool(Nothing))
+        Assert.Equal(5.0, clsUtil.GetValue(Of Double)(5))
+        Assert.Equal(5L, clsUtil.GetValue(Of Long)(5D))
+    End Sub
+
+    <Fact>
+    Public Sub DateMMddyyyy_gives_eight_digits_in_a_culture_with_dots()
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Try
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+            Assert.Equal("12162026", clsUtil.DateMMddyyyy(#12/16/2026#))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
     End Sub
 End Class
 
@@ -146,6 +167,12 @@ Public Class UserDGV1Tests
             OnGridEvent("OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, rcSource.X + 5, rcSource.Y + 5, 0))
             OnGridEvent("OnDragDrop", New DragEventArgs(New DataObject(grid.DataGridView1.Rows(1)), 0, ptTarget.X, ptTarget.Y, DragDropEffects.Move, DragDropEffects.Move))
             Assert.Equal({"a", "c", "d", "b"}, grid.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value.ToString).ToArray())
+
+            ' While users may add rows, Clear List with nothing selected leaves only the new-row placeholder.
+            grid.DataGridView1.AllowUserToAddRows = True
+            grid.DataGridView1.ClearSelection()
+            grid.btnClearList.PerformClick()
+            Assert.True(grid.DataGridView1.Rows.Cast(Of DataGridViewRow).Single().IsNewRow)
         End Using
     End Sub
 End Class

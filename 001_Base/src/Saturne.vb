@@ -912,7 +912,7 @@ Public Class clsOutlookRedemption
                 'check if string has a value
                 If Attachment.Trim() <> "" Then
                     'add attachement to item
-                    safeItem.Attachments.ADD(Attachment)
+                    safeItem.Attachments.ADD(Attachment.Trim())
                 End If
             Next
 

@@ -110,8 +110,11 @@ Partial Public Class UserDGV1
 
       Dim rowIdx As Integer
       ' Counting down keeps the indices of the rows not yet visited unchanged as rows are removed.
+      ' The new-row placeholder stays, as above.
       For rowIdx = clsDataSetUtility.GetRowCount(DataGridView1) - 1 To 0 Step -1
-        DataGridView1.Rows.RemoveAt(DataGridView1.Rows(rowIdx).Index)
+        If (Not DataGridView1.Rows(rowIdx).IsNewRow) Then
+          DataGridView1.Rows.RemoveAt(DataGridView1.Rows(rowIdx).Index)
+        End If
       Next
 
     End If

@@ -130,9 +130,8 @@ Public Class clsUtil
     ''' <returns>converted double value of given variable</returns>
     ''' <remarks></remarks>
     Public Shared Function BetterCDbl(ByVal oExpression As Object) As Double
-        ' Or evaluates both sides, so Nothing throws on ToString. CDbl parses text with the
-        ' current culture.
-        If IsDBNull(oExpression) Or oExpression.ToString = String.Empty Then
+        ' DBNull, Nothing and empty text give 0. CDbl parses text with the current culture.
+        If IsDBNull(oExpression) OrElse IsNothing(oExpression) OrElse oExpression.ToString = String.Empty Then
             Return 0
         End If
         Return CDbl(oExpression)
@@ -146,7 +145,7 @@ Public Class clsUtil
     Public Shared Function BetterCBool(ByVal oExpression As Object) As Boolean
         ' Non-empty text must be "True", "False" or numeric (non-zero is True); anything else
         ' makes CBool throw.
-        If IsDBNull(oExpression) Or oExpression.ToString = String.Empty Then
+        If IsDBNull(oExpression) OrElse IsNothing(oExpression) OrElse oExpression.ToString = String.Empty Then
             Return False
         End If
         Return CBool(oExpression)
@@ -197,9 +196,9 @@ Public Class clsUtil
     End Function
 
     Public Shared Function DateMMddyyyy(ByRef dDate As DateTime) As String
-        ' A "/" in a custom format becomes the culture's date separator, so both "/" and "-" are
-        ' stripped, leaving eight digits in MMddyyyy order.
-        Dim sDateString As String = DateTime.Parse(dDate.ToString, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat).ToString("MM/dd/yyyy").Replace("/", "")
+        ' Formatted in the invariant culture, whose date separator is "/", so stripping it leaves
+        ' eight digits in MMddyyyy order whatever the current culture's separator.
+        Dim sDateString As String = DateTime.Parse(dDate.ToString, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture).Replace("/", "")
         sDateString = sDateString.Replace("-", "")
         Return sDateString
     End Function
@@ -269,10 +268,10 @@ Public Class clsUtil
         ' normal cast throw exceptions
         Try
             ' cast it to the specified return type
-            ret = DirectCast(value, T)
+            ret = CType(value, T)
         Catch ex As Exception
-            ' DirectCast only unboxes the exact type. A boxed Integer read as Long or Double lands
-            ' here, and the default of T is returned.
+            ' CType converts between number types, so a boxed Integer read as Long or Double
+            ' works. A value that cannot convert lands here, and the default of T is returned.
             clsError.FormatErrorText(ex, "")
         End Try
         Return ret
@@ -386,7 +385,7 @@ Public Class clsUtil
     Public Function BitSet(ByVal Number As Long, ByVal Bit As Long) As Long
 
         If Bit = 31 Then
-            Number = &H80000000 Or Number
+            Number = &H80000000L Or Number
         Else
             Number = 2 ^ Bit Or Number
         End If
@@ -400,7 +399,7 @@ Public Class clsUtil
         BitIsSet = False
 
         If Bit = 31 Then
-            If (Number And &H80000000) <> 0 Then BitIsSet = True
+            If (Number And &H80000000L) <> 0 Then BitIsSet = True
         Else
             ' BitIsSet(5, 2) is True and BitIsSet(5, 1) is False.
             If (Number And 2 ^ Bit) <> 0 Then BitIsSet = True
