@@ -115,6 +115,7 @@ Public Class Form1
             System.Threading.Thread.Sleep(1000)
             If Not m_oDBX.GetObjectDBX(dVer) Then
                 ToolStripStatusLabel1.Text = "Cannot connect to AutoCAD!"
+                m_oDBX.CloseAutoCAD()
                 Throw New Exception("Cannot connect to AutoCAD!")
             End If
         End If
@@ -159,7 +160,7 @@ Public Class Form1
         m_oDBX.OpenDoc(My.Application.Info.DirectoryPath & "\wa.dwg")
 
         m_PerformanceTime.Stop()
-        lblTimeSearch.Text = "Process completed in " & String.Format("{0:00}:{1:00}:{2:00}", m_PerformanceTime.Elapsed.TotalHours, m_PerformanceTime.Elapsed.Minutes, m_PerformanceTime.Elapsed.Seconds).ToString() & " [h:min:sec]"
+        lblTimeSearch.Text = "Process completed in " & String.Format("{0:00}:{1:00}:{2:00}", Int(m_PerformanceTime.Elapsed.TotalHours), m_PerformanceTime.Elapsed.Minutes, m_PerformanceTime.Elapsed.Seconds).ToString() & " [h:min:sec]"
         m_PerformanceTime.Reset()
         Me.Refresh()
 

@@ -25,7 +25,7 @@ Public Class clsAccess_Local
             '
             dbEng = New DBEngine
             If sPASSWORD > "" Then
-                dbEng.CompactDatabase(sDBFILE, sNewDB, ";LANGID=0x0409;CP=1252;COUNTRY=0", , ";pwd=" & sPASSWORD)
+                dbEng.CompactDatabase(sDBFILE, sNewDB, ";LANGID=0x0409;CP=1252;COUNTRY=0;pwd=" & sPASSWORD, , ";pwd=" & sPASSWORD)
             Else
                 dbEng.CompactDatabase(sDBFILE, sNewDB)
             End If
