@@ -69,6 +69,21 @@ Public Class SearchTests
             Assert.Equal(lOthers(i), CLng(m_objFiles.ExecuteScalar("SELECT COUNT(*) FROM " & sTables(i))))
         Next
     End Sub
+
+    <Fact>
+    Public Sub With_no_database_chosen_no_query_runs()
+        Const flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Using frm As New DWG_Search.Form1()
+            ' As Form1_Load leaves it when the first run's database dialog is cancelled.
+            Dim objFiles As New DWG_Search.clsAccess_Local()
+            objFiles.SetConnectionString = "PROVIDER=Microsoft.Jet.OLEDB.4.0;Data Source=;Mode=Share Deny None; Jet OLEDB:Database Password='<db-password>'"
+            GetType(DWG_Search.Form1).GetField("objFiles", flags).SetValue(frm, objFiles)
+            Assert.NotEqual(IntPtr.Zero, frm.Handle)
+            frm.txtFileName.Text = "a.dwg"
+            GetType(DWG_Search.Form1).GetMethod("btnShowAllFiles_Click", flags).Invoke(frm, New Object() {Nothing, Nothing})
+            Assert.Equal(0, frm.dgvMain.Rows.Count)
+        End Using
+    End Sub
 End Class
 
 ''' <summary>

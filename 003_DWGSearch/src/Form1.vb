@@ -270,6 +270,8 @@ Public Class Form1
                 Exit Sub
             End If
         End If
+        ' No query while no database file is chosen (the dialog was cancelled); Settings chooses one.
+        If Not System.IO.File.Exists(sDBPathAndFileName) Then Exit Sub
 
         ToolStripStatusLabel1.Text = "Please wait. Searching..."
         ToolStripStatusLabel1.BackColor = Color.Red
@@ -315,6 +317,7 @@ Public Class Form1
                 Exit Sub
             End If
         End If
+        If Not System.IO.File.Exists(sDBPathAndFileName) Then Exit Sub
 
         ToolStripStatusLabel1.Text = "Please wait. Searching..."
         ToolStripStatusLabel1.BackColor = Color.Red
