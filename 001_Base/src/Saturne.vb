@@ -63,7 +63,6 @@ Public Class clsMySQL
 
         Dim DT_Table As DataTable         'table of PROG_USERS rows
         Dim sSQL As String
-        Dim exReturned As Exception
 
         Try
 
@@ -118,8 +117,7 @@ Public Class clsMySQL
             End If  'PROG_USERS Insert/Update
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
         End Try
 
     End Sub
@@ -128,7 +126,6 @@ Public Class clsMySQL
         'Update a row in the PROG_USERS table to indicate that the user is no longer connected.
 
         Dim sSQL As String
-        Dim exReturned As Exception
 
         TableName = "PROG_USERS"
 
@@ -146,8 +143,7 @@ Public Class clsMySQL
             End If
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
         End Try
 
     End Sub
@@ -158,7 +154,6 @@ Public Class clsMySQL
 
         Dim sSQL As String
         Dim DT_Table As DataTable
-        Dim exReturned As Exception
 
         'Get the constant value from the CONSTANT table.
         sSQL = "SELECT CONSTANT.valeur" & _
@@ -178,8 +173,7 @@ Public Class clsMySQL
             Return DT_Table.Rows(0)(0).ToString().Trim
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return ""
         End Try
@@ -233,9 +227,7 @@ Public Class clsMySQL
         Try
             Return GetDataSet(sSQL).Tables(0)
         Catch ex As Exception
-            Dim exReturned As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
             Return Nothing
         End Try
     End Function
@@ -265,14 +257,14 @@ Public Class clsMySQL
         End If
 
         While iNumberOfDays <> 0
-            dDate = dDate.AddDays(1 * iDayStep)
-            iNumberOfDays = iNumberOfDays + (1 * iDayStep * -1)
+            dDate = dDate.AddDays(iDayStep)
+            iNumberOfDays = iNumberOfDays - iDayStep
 
-            dr = m_dtCanadianHolidays.Select(String.Format("FERIE_DATE='{0}'", Convert.ToDateTime(dDate).ToShortDateString), "FERIE_DATE")
+            dr = m_dtCanadianHolidays.Select(String.Format("FERIE_DATE='{0}'", dDate.ToShortDateString), "FERIE_DATE")
             If dr.Length = 1 Then
-                iNumberOfDays = iNumberOfDays + (1 * iDayStep)
-            ElseIf Weekday(dDate, FirstDayOfWeek.Sunday) = 7 Or Weekday(dDate, FirstDayOfWeek.Sunday) = 1 Then
-                iNumberOfDays = iNumberOfDays + (1 * iDayStep)
+                iNumberOfDays = iNumberOfDays + iDayStep
+            ElseIf Weekday(dDate, FirstDayOfWeek.Sunday) = vbSaturday Or Weekday(dDate, FirstDayOfWeek.Sunday) = vbSunday Then
+                iNumberOfDays = iNumberOfDays + iDayStep
             End If
         End While
 
@@ -286,7 +278,6 @@ Public Class clsMySQL
 
         Dim sSQL As String
         Dim DT_Table As DataTable         'table of PTM_PERS_NO
-        Dim exReturned As Exception
 
         sSQL = " SELECT " & _
             " EMP.ptm_pers_no " & _
@@ -309,8 +300,7 @@ Public Class clsMySQL
             Return CType(DT_Table.Rows(0).Item(0), Integer)
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return -1
         End Try
@@ -323,7 +313,6 @@ Public Class clsMySQL
 
         Dim sSQL As String
         Dim DT_Table As DataTable       'table of pers_no
-        Dim exReturned As Exception
 
         sSQL = " SELECT " & _
             " EMP.pers_no " & _
@@ -345,8 +334,7 @@ Public Class clsMySQL
             Return CType(DT_Table.Rows(0).Item(0), Integer)
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return -1
         End Try
@@ -359,7 +347,6 @@ Public Class clsMySQL
 
         Dim sSQL As String
         Dim DT_Table As DataTable       'table of names
-        Dim exReturned As Exception
 
         'get full name based on pers_no
         sSQL = " SELECT " & _
@@ -381,8 +368,7 @@ Public Class clsMySQL
             Return DT_Table.Rows(0).Item(0).ToString()
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return ""
         End Try
@@ -391,7 +377,6 @@ Public Class clsMySQL
     Public Function Get_Printer(ByVal iSatPersNo As Integer) As String
         Dim sSQL As String
         Dim DT_Table As DataTable       'table of printer names
-        Dim exReturned As Exception
 
         'get printer name based on pers_no
         sSQL = " SELECT " & _
@@ -413,8 +398,7 @@ Public Class clsMySQL
             Return DT_Table.Rows(0).Item(0).ToString()
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return ""
         End Try
@@ -436,7 +420,6 @@ Public Class clsMySQL
 
     Public Function Get_Addr_Dtl(ByVal iAddr_No As Integer) As DataTable
         Dim sSQL As String
-        Dim exReturned As Exception
 
         sSQL = " SELECT " & _
                 " cust_no, " & _
@@ -457,8 +440,7 @@ Public Class clsMySQL
         Try
             Return GetDataSet(sSQL).Tables(0)
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
             Return Nothing
         End Try
     End Function
@@ -470,7 +452,6 @@ Public Class clsMySQL
         '11 avril 2007 Check pour aller chercher employees actif
         '--------------------------------------------------------
         Dim sSQL As String
-        Dim exReturned As Exception
 
         sSQL = " SELECT " & _
         " CONCAT(pers.first_name, ' ', pers.last_name) AS Pers_name, " & _
@@ -487,8 +468,7 @@ Public Class clsMySQL
             Return GetDataSet(sSQL).Tables(0)
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return Nothing
         End Try
@@ -526,7 +506,6 @@ Public Class clsMySQL
 
         Dim sSQL As String
         Dim DT_Table As DataTable       'table of login levels
-        Dim exReturned As Exception
 
         'Get login level from emp table.
         sSQL = " SELECT " & _
@@ -548,8 +527,7 @@ Public Class clsMySQL
             Return DT_Table.Rows(0).Item(0).ToString()
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return ""
         End Try
@@ -647,7 +625,6 @@ Public Class clsOracle
     Public Function Get_Std_Cost(ByVal iPart_no As Integer) As Double
         Dim sSQL As String
         Dim DT_Table As DataTable
-        Dim exReturned As Exception
 
         sSQL = " SELECT " & _
         " part_no, " & _
@@ -676,8 +653,7 @@ Public Class clsOracle
             Return CType(DT_Table.Rows(0)("std_cost"), Double)
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return 0
         End Try
@@ -689,7 +665,6 @@ Public Class clsOracle
 
         Dim sSQL As String
         Dim DT_Table As DataTable
-        Dim exReturned As Exception
 
 
         sSQL = " SELECT " & _
@@ -714,8 +689,7 @@ Public Class clsOracle
             Return DT_Table.Rows(0)("PART_DESC").ToString()
 
         Catch ex As Exception
-            exReturned = ex
-            clsError.FormatErrorText(exReturned, "")
+            clsError.FormatErrorText(ex, "")
 
             Return ""
         End Try
@@ -837,9 +811,9 @@ Public Class clsOutlookRedemption
         'sAttachmentPathAndFileNames multiple email attachments must be separted by a ";"
 
         Dim item
-        Dim rol
+        Dim oMapiUtils
         Dim ol
-        Dim iRecipts As Object
+        Dim oRecipient As Object
         Dim safeItem
         Try
 
@@ -862,8 +836,8 @@ Public Class clsOutlookRedemption
                 'add normal recepient
                 If sendToEmail <> "" Then
 
-                    iRecipts = safeItem.Recipients.ADD(sendToEmail)
-                    iRecipts.TYPE = 1
+                    oRecipient = safeItem.Recipients.ADD(sendToEmail)
+                    oRecipient.TYPE = 1
 
                 End If 'sEndtoEMAIL not null
 
@@ -880,8 +854,8 @@ Public Class clsOutlookRedemption
                 If ccToEmail <> "" Then
 
                     'add new recepient
-                    iRecipts = safeItem.Recipients.ADD(ccToEmail)
-                    iRecipts.TYPE = 2
+                    oRecipient = safeItem.Recipients.ADD(ccToEmail)
+                    oRecipient.TYPE = 2
                 End If
 
             Next 'for para separe par ";"
@@ -896,8 +870,8 @@ Public Class clsOutlookRedemption
                 If blindEmail <> "" Then
 
                     'add new recipient
-                    iRecipts = safeItem.Recipients.ADD(blindEmail)
-                    iRecipts.TYPE = 3
+                    oRecipient = safeItem.Recipients.ADD(blindEmail)
+                    oRecipient.TYPE = 3
                 End If
 
             Next 'for para separe par ";"
@@ -930,13 +904,13 @@ Public Class clsOutlookRedemption
         Finally
 
             'close
-            rol = CreateObject("Redemption.MAPIUtils")
-            rol.CleanUp()
+            oMapiUtils = CreateObject("Redemption.MAPIUtils")
+            oMapiUtils.CleanUp()
             safeItem = Nothing
             ol = Nothing
             item = Nothing
-            iRecipts = Nothing
-            rol = Nothing
+            oRecipient = Nothing
+            oMapiUtils = Nothing
 
         End Try
 

@@ -31,11 +31,7 @@ Public Module clsDataSetUtility
   Public Function GetColumnFromRowObject(ByVal row As DataRow, _
                             ByVal columnName As String) As Object
 
-    Dim objReturn As Object
-
-    objReturn = CObj(row(columnName))
-
-    Return objReturn
+    Return row(columnName)
 
   End Function
 

@@ -14,17 +14,12 @@ Public Class clsUtil
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function Max(ByVal ParamArray Items As Double()) As Double
-        Dim mIndex As Integer
         ' An empty array throws here. The strict > keeps the first of equal maxima.
         Dim mMax As Double = Items(0)
-        mIndex = 0
-        Dim i As Integer = 0
         For Each Value In Items
             If Value > mMax Then
                 mMax = Value
-                mIndex = i
             End If
-            i += 1
         Next Value
         Return mMax
     End Function
@@ -36,17 +31,12 @@ Public Class clsUtil
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function Min(ByVal ParamArray Items As Double()) As Double
-        Dim mIndex As Integer
         ' An empty array throws here. The strict < keeps the first of equal minima.
         Dim mMin As Double = Items(0)
-        mIndex = 0
-        Dim i As Integer = 0
         For Each Value In Items
             If Value < mMin Then
                 mMin = Value
-                mIndex = i
             End If
-            i += 1
         Next Value
         Return mMin
     End Function
@@ -91,8 +81,7 @@ Public Class clsUtil
     Public Shared Function BitIsSet(ByVal iNumber As Int32, ByVal iBitnum As Int32) As Boolean
         ' The shift count is masked to 5 bits, so bit 32 tests bit 0. Bit 31 gives a negative
         ' mask, which is still non-zero when set.
-        Dim lTemp As Int32 = (iNumber And (1 << iBitnum))
-        Return (lTemp <> 0)
+        Return (iNumber And (1 << iBitnum)) <> 0
     End Function
     ''' <summary>
     ''' Converts a variable to integer giving a default empty string value
@@ -155,50 +144,38 @@ Public Class clsUtil
     ''' The parameter only selects this overload, which returns text; its value is ignored.
     ''' </summary>
     Public Shared Function DateTimeMM_dd_yyyy(ByVal dummy As String) As String
-        Dim provider As IFormatProvider = New CultureInfo("en-US", True)
-        Dim dDateTime As String = Now.ToString
-        ' Going through Now.ToString drops fractions of a second. "m" leaves minutes unpadded, so
-        ' 09:05:07 becomes "09:5:07".
-        dDateTime = Convert.ToDateTime(dDateTime).ToString("MM-dd-yyyy HH:m:ss")
-
-        Dim NewDateTime As DateTime = DateTime.ParseExact(dDateTime, "MM-dd-yyyy HH:m:ss", provider)
-        Return dDateTime
+        ' "m" leaves minutes unpadded, so 09:05:07 becomes "09:5:07".
+        Return Now.ToString("MM-dd-yyyy HH:m:ss")
     End Function
     Public Shared Function DateTimeMM_dd_yyyy() As DateTime
         Dim provider As IFormatProvider = New CultureInfo("en-US", True)
-        Dim dDateTime As String = Now.ToString
-        dDateTime = Convert.ToDateTime(dDateTime).ToString("MM-dd-yyyy HH:m:ss")
+        Dim sDateTime As String = Now.ToString("MM-dd-yyyy HH:m:ss")
 
         ' The result is the current time at whole-second precision.
-        Dim NewDateTime As DateTime = DateTime.ParseExact(dDateTime, "MM-dd-yyyy HH:m:ss", provider)
+        Dim NewDateTime As DateTime = DateTime.ParseExact(sDateTime, "MM-dd-yyyy HH:m:ss", provider)
         Return NewDateTime
     End Function
     Public Shared Function Date_yyyy_MM_dd_HH_m_ss(ByRef dDate As DateTime) As String
         ' Minutes are unpadded here too: 14:05:09 is written "14:5:09".
-        Dim dDateTime As String = Convert.ToDateTime(dDate.ToString).ToString("yyyy-MM-dd HH:m:ss")
-        Return dDateTime
+        Return dDate.ToString("yyyy-MM-dd HH:m:ss")
     End Function
 
     Public Shared Function Date_yyyy_MM_dd(ByRef dDate As DateTime) As String
-        ' ToShortDateString drops the time of day before formatting.
-        Dim dDateTime As String = Convert.ToDateTime(dDate.ToShortDateString.ToString).ToString("yyyy-MM-dd")
-        Return dDateTime
+        Return dDate.ToString("yyyy-MM-dd")
     End Function
 
     Public Shared Function DateMM_dd_yyyy(ByRef dDate As DateTime) As String
-        Dim dDateTime As String = Convert.ToDateTime(dDate.ToString).ToString("MM-dd-yyyy")
-        Return dDateTime
+        Return dDate.ToString("MM-dd-yyyy")
     End Function
 
     Public Shared Function Date_dd_MM_yy(ByRef dDate As DateTime) As String
-        Dim dDateTime As String = Convert.ToDateTime(dDate.ToString).ToString("dd-MM-yy")
-        Return dDateTime
+        Return dDate.ToString("dd-MM-yy")
     End Function
 
     Public Shared Function DateMMddyyyy(ByRef dDate As DateTime) As String
         ' Formatted in the invariant culture, whose date separator is "/", so stripping it leaves
         ' eight digits in MMddyyyy order whatever the current culture's separator.
-        Dim sDateString As String = DateTime.Parse(dDate.ToString, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat).ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture).Replace("/", "")
+        Dim sDateString As String = dDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture).Replace("/", "")
         sDateString = sDateString.Replace("-", "")
         Return sDateString
     End Function
@@ -410,7 +387,6 @@ Public Class clsUtil
 
 #Region "Array Manipulation"
     Public Shared Function RemoveEmptyStringInArray(ByRef OrigArray() As String) As String()
-        Dim Unique As New Collection
         ' Starts with zero length, so all-blank input gives an empty array, not Nothing.
         Dim newarr(-1) As String
         For i As Integer = 0 To OrigArray.Length - 1
@@ -426,7 +402,6 @@ Public Class clsUtil
     End Function
 
     Public Shared Function DistinctStringInArray(ByRef OrigArray() As String) As String()
-        Dim Unique As New Collection
         Dim Distinct(0) As String
         Dim aList As New ArrayList
         Dim CopyCount As Integer = OrigArray.Length - 1
