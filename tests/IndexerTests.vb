@@ -1,6 +1,6 @@
 
 ''' <summary>
-''' DWG Indexer's job: Form1's own search and read of a folder of drawings, on a database made from the
+''' DWG Indexer: Form1's own search and read of a folder of drawings, on a database made from the
 ''' shipped schema, with the AutoCAD that clsObjectDBXLateBind creates.
 ''' </summary>
 Public Class IndexerTests

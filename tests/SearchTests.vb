@@ -1,5 +1,5 @@
 ''' <summary>
-''' DWG Search's job: clsAccess_Local as Form1 connects and calls it, on a database made from the
+''' DWG Search: clsAccess_Local as Form1 connects and calls it, on a database made from the
 ''' indexer's schema with rows written here.
 ''' </summary>
 Public Class SearchTests

@@ -134,9 +134,6 @@ Public Class Form1
 
         m_cDataSetProcess.InitializeDataSets()
 
-        Dim sFileFilter(0) As String
-        sFileFilter(0) = "*.dwg"
-
         ' Directory paths are built by plain concatenation, so the trailing backslash is required.
         If Not txtWorkingDirectory.Text.EndsWith("\") Then
             txtWorkingDirectory.Text = txtWorkingDirectory.Text & "\"
@@ -151,7 +148,7 @@ Public Class Form1
 
         lblTimeSearch.Text = ""
         ToolStripStatusLabel1.Text = "Please wait. Searching. . ."
-        ToolStripStatusLabel1.ForeColor = ColorTranslator.FromOle(&HFF)
+        ToolStripStatusLabel1.ForeColor = Color.Red
         m_PerformanceTime.Start()
 
         Dim FoundFiles(0) As AllFiles
@@ -160,7 +157,7 @@ Public Class Form1
         m_oDBX.OpenDoc(My.Application.Info.DirectoryPath & "\wa.dwg")
 
         m_PerformanceTime.Stop()
-        lblTimeSearch.Text = "Process completed in " & String.Format("{0:00}:{1:00}:{2:00}", Int(m_PerformanceTime.Elapsed.TotalHours), m_PerformanceTime.Elapsed.Minutes, m_PerformanceTime.Elapsed.Seconds).ToString() & " [h:min:sec]"
+        lblTimeSearch.Text = "Process completed in " & String.Format("{0:00}:{1:00}:{2:00}", Int(m_PerformanceTime.Elapsed.TotalHours), m_PerformanceTime.Elapsed.Minutes, m_PerformanceTime.Elapsed.Seconds) & " [h:min:sec]"
         m_PerformanceTime.Reset()
         Me.Refresh()
 
@@ -186,13 +183,13 @@ Public Class Form1
 
 
         ToolStripStatusLabel1.Text = "Searching directory: " & sPath
-        ToolStripStatusLabel1.ForeColor = ColorTranslator.FromOle(&HFF)
+        ToolStripStatusLabel1.ForeColor = Color.Red
         Application.DoEvents()
         ' The check comes after DoEvents so that a Cancel click handled there stops the search
         ' before this folder is read.
         If btnExit.Text = "Exit" Then
             ToolStripStatusLabel1.Text = "User Cancelled"
-            ToolStripStatusLabel1.ForeColor = ColorTranslator.FromOle(&HFF)
+            ToolStripStatusLabel1.ForeColor = Color.Red
             Exit Sub
         End If
 
@@ -215,7 +212,6 @@ Public Class Form1
                 Try
                     clsInfoEx = New clsFileInfoEx(f)
                     clsInfo = clsInfoEx.FileInfo
-                    Dim iFileID As Integer = 0
                     ' Element 0 was created before the search as a placeholder, so UBound equals
                     ' the number of files found so far. After three files, UBound is 3.
                     ReDim Preserve FoundFiles(UBound(FoundFiles) + 1)
@@ -228,7 +224,7 @@ Public Class Form1
 
                     If btnExit.Text = "Exit" Then
                         ToolStripStatusLabel1.Text = "User interrupted"
-                        ToolStripStatusLabel1.ForeColor = ColorTranslator.FromOle(&HFF)
+                        ToolStripStatusLabel1.ForeColor = Color.Red
                         Exit Sub
                     End If
 
@@ -303,22 +299,18 @@ Public Class Form1
 
     Private Sub ReadEntities(ByVal dsFileReturned As DataSet, ByVal clsInfo As System.IO.FileInfo, ByVal sDirectoryName As String, Optional ByVal iFileID As Integer = 0)
         Application.DoEvents()
-        Dim bContinue As Boolean = False
-        Dim bTextPass As Boolean = False
-        Dim bBlockPass As Boolean = False
-        Dim iRecordCount As Integer
 
         Dim sFullPathAndName As String = sDirectoryName & clsInfo.Name
 
         Dim dNow As DateTime
         Dim sDateTimeOutput As String
-        Dim SystemCulture As System.IFormatProvider
+        Dim oUSCulture As System.IFormatProvider
         dNow = DateTime.Now()
         ' This rounds the timestamp down to whole seconds by formatting it and parsing it back
         ' with en-US. For example, 14:03:27.845 becomes 14:03:27.
-        sDateTimeOutput = Convert.ToDateTime(dNow.ToString).ToString("MM-dd-yyyy HH:mm:ss")
-        SystemCulture = New System.Globalization.CultureInfo("en-US", True)
-        dNow = DateTime.ParseExact(sDateTimeOutput, "MM-dd-yyyy HH:mm:ss", SystemCulture)
+        sDateTimeOutput = dNow.ToString("MM-dd-yyyy HH:mm:ss")
+        oUSCulture = New System.Globalization.CultureInfo("en-US", True)
+        dNow = DateTime.ParseExact(sDateTimeOutput, "MM-dd-yyyy HH:mm:ss", oUSCulture)
 
         Try
             If m_oDBX.OpenDoc(sFullPathAndName) Then
@@ -330,11 +322,11 @@ Public Class Form1
                     iFileID = m_cDataSetProcess.AddFileData(clsInfo, sDirectoryName, "Indexing not completed!")
                 End If
 
-                iRecordCount = m_cDataSetProcess.SaveDataSet(m_oDBX.GetBlockDefinitions(m_cDataSetProcess.Get_dsBlockDef, iFileID))
+                m_cDataSetProcess.SaveDataSet(m_oDBX.GetBlockDefinitions(m_cDataSetProcess.Get_dsBlockDef, iFileID))
 
-                iRecordCount = m_cDataSetProcess.SaveDataSet(m_oDBX.GetBlockReferencesAndXrefsDBX(m_cDataSetProcess.Get_dsBlockRef, iFileID))
+                m_cDataSetProcess.SaveDataSet(m_oDBX.GetBlockReferencesAndXrefsDBX(m_cDataSetProcess.Get_dsBlockRef, iFileID))
 
-                iRecordCount = m_cDataSetProcess.SaveDataSet(m_oDBX.GetTextItems(m_cDataSetProcess.Get_dsText, iFileID))
+                m_cDataSetProcess.SaveDataSet(m_oDBX.GetTextItems(m_cDataSetProcess.Get_dsText, iFileID))
                 ' The button text doubles as the cancel flag. If Cancel was clicked during the
                 ' saves, the text is already "Exit", so the record keeps "Indexing not completed!"
                 ' and is retried on the next run.

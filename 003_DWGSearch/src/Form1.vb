@@ -357,7 +357,7 @@ Public Class Form1
         If e.RowIndex < 0 Then Exit Sub
         ' While btnExit reads "Cancel", links are not opened.
         If btnExit.Text = "Cancel" Then
-            MsgBox("The application cannot open files while searching!" & Chr(13) & "You can press Cancel button or wait for the search to end, then click on links again to open files or folders.")
+            MsgBox("The application cannot open files while searching!" & vbCr & "You can press Cancel button or wait for the search to end, then click on links again to open files or folders.")
             Exit Sub
         End If
         Try
@@ -368,7 +368,7 @@ Public Class Form1
                 ' A folder link opens the folder in the shell. If it is missing, the user may
                 ' delete that file's rows by FileID.
                 If Not System.IO.Directory.Exists(strFileName) Then
-                    If MsgBox("Folder:" & Chr(13) & Chr(10) & strFileName & Chr(13) & Chr(10) & "is not found. " & Chr(13) & Chr(10) & "Do you wish to remove related data from the database?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                    If MsgBox("Folder:" & vbCrLf & strFileName & vbCrLf & "is not found. " & vbCrLf & "Do you wish to remove related data from the database?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         objFiles.DeleteOrphanFileEntries(dgvMain.Rows(e.RowIndex).Cells("FileID").Value.ToString)
                         ' Re-runs the search with the current box contents so deleted rows leave
                         ' the grid.
@@ -384,7 +384,7 @@ Public Class Form1
                 ' one, e.g. "C:\Drawings\" & "A1.dwg" gives "C:\Drawings\A1.dwg".
                 strFileName = dgvMain.Rows(e.RowIndex).Cells("File Path").Value.ToString() & dgvMain.Rows(e.RowIndex).Cells(e.ColumnIndex).Value.ToString()
                 If Not System.IO.File.Exists(strFileName) Then
-                    If MsgBox("File:" & Chr(13) & Chr(10) & strFileName & Chr(13) & Chr(10) & "is not found. " & Chr(13) & Chr(10) & "Do you wish to remove related data from the database?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+                    If MsgBox("File:" & vbCrLf & strFileName & vbCrLf & "is not found. " & vbCrLf & "Do you wish to remove related data from the database?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                         objFiles.DeleteOrphanFileEntries(dgvMain.Rows(e.RowIndex).Cells("FileID").Value.ToString)
                         GetEntities(Nothing, Nothing)
                     Else

@@ -52,38 +52,38 @@ Public Class clsAccess_Local
 
         ' All three text criteria are columns of tbTextItems, so any one of them means that table
         ' must be joined.
-        Dim bTextInModelSpace As Boolean
+        Dim bTextItems As Boolean
         If sTextInModelSpaceCriteria.Trim.Length > 0 Or _
         sTextPaperSpaceCriteria.Trim.Length > 0 Or _
         sTextInBlocksCriteria.Trim.Length > 0 Then
-            bTextInModelSpace = True
+            bTextItems = True
         Else
-            bTextInModelSpace = False
+            bTextItems = False
         End If
 
         Dim sTableFilter As String
         ' Only the tables whose columns are selected or filtered are joined. An INNER JOIN to an
         ' unused table would drop every file that has no rows there. For example, a text-only
         ' search would miss drawings without blocks.
-        If bTextInModelSpace = True And sBlockDefinitionsCriteria.Trim.Length = 0 And sBlockReferencesCriteria.Trim.Length = 0 Then
+        If bTextItems = True And sBlockDefinitionsCriteria.Trim.Length = 0 And sBlockReferencesCriteria.Trim.Length = 0 Then
             sTableFilter = " tbFiles INNER JOIN tbTextItems ON tbFiles.FileID = tbTextItems.FileID "
 
-        ElseIf bTextInModelSpace = False And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length = 0 Then
+        ElseIf bTextItems = False And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length = 0 Then
             sTableFilter = " tbFiles INNER JOIN tbBlockDefinitions ON tbFiles.FileID = tbBlockDefinitions.FileID "
 
-        ElseIf bTextInModelSpace = False And sBlockDefinitionsCriteria.Trim.Length = 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
+        ElseIf bTextItems = False And sBlockDefinitionsCriteria.Trim.Length = 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
             sTableFilter = " tbFiles INNER JOIN tbBlockReferences ON tbFiles.FileID = tbBlockReferences.FileID "
 
-        ElseIf bTextInModelSpace = True And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length = 0 Then
+        ElseIf bTextItems = True And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length = 0 Then
             sTableFilter = " (( tbFiles INNER JOIN tbTextItems ON tbFiles.FileID = tbTextItems.FileID )  INNER JOIN tbBlockDefinitions ON tbFiles.FileID = tbBlockDefinitions.FileID ) "
 
-        ElseIf bTextInModelSpace = True And sBlockDefinitionsCriteria.Trim.Length = 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
+        ElseIf bTextItems = True And sBlockDefinitionsCriteria.Trim.Length = 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
             sTableFilter = " (( tbFiles INNER JOIN tbTextItems ON tbFiles.FileID = tbTextItems.FileID )  INNER JOIN tbBlockReferences ON tbFiles.FileID = tbBlockReferences.FileID ) "
 
-        ElseIf bTextInModelSpace = False And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
+        ElseIf bTextItems = False And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
             sTableFilter = " (( tbFiles INNER JOIN tbBlockDefinitions ON tbFiles.FileID = tbBlockDefinitions.FileID )  INNER JOIN tbBlockReferences ON tbFiles.FileID = tbBlockReferences.FileID ) "
 
-        ElseIf bTextInModelSpace = True And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
+        ElseIf bTextItems = True And sBlockDefinitionsCriteria.Trim.Length > 0 And sBlockReferencesCriteria.Trim.Length > 0 Then
             sTableFilter = " (( tbFiles INNER JOIN tbTextItems ON tbFiles.FileID = tbTextItems.FileID )  INNER JOIN tbBlockDefinitions ON tbFiles.FileID = tbBlockDefinitions.FileID )  INNER JOIN tbBlockReferences ON tbFiles.FileID = tbBlockReferences.FileID "
 
         Else
