@@ -175,9 +175,7 @@ Public Class clsUtil
     Public Shared Function DateMMddyyyy(ByRef dDate As DateTime) As String
         ' Formatted in the invariant culture, whose date separator is "/", so stripping it leaves
         ' eight digits in MMddyyyy order whatever the current culture's separator.
-        Dim sDateString As String = dDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture).Replace("/", "")
-        sDateString = sDateString.Replace("-", "")
-        Return sDateString
+        Return dDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture).Replace("/", "")
     End Function
 
 #End Region
